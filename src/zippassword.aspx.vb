@@ -4,7 +4,6 @@ Partial Public Class zippassword
     Protected WithEvents ZipPassword As TextBox
     Protected WithEvents OKButton As Button
 
-    ' Keeps the password for the export, then has the page that opened this one export.
     Protected Sub OKButton_Click(sender As Object, e As EventArgs) Handles OKButton.Click
         If ZipPassword.Text = "" Then
             Response.Write("Please enter a zip password.")

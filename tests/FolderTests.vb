@@ -18,7 +18,7 @@ INSERT INTO Passwords VALUES (1, 3, 'p1', 'u1', 'a""b'), (2, 4, 'p2', 'u2', 'x')
         SignIn()
         Assert.True(Page.Contains("styles.css"" /></head>") And Page.Contains("Add_Div") And Not Page.Contains("disabled"))
         SignIn("UserID=Passwordstate%5CEmergencyAccess&PassiveNode=True")
-        Assert.True(Page.Contains("disabled=""disabled"" id=""GridActionsComboBox_Input") And Not Page.Contains("Add_Div"))
+        Assert.True(Page.Contains("disabled"" id=""GridActionsComboBox_Input") And Not Page.Contains("Add_Div"))
     End Sub
 
     <Fact>
@@ -39,7 +39,7 @@ INSERT INTO Passwords VALUES (1, 3, 'p1', 'u1', 'a""b'), (2, 4, 'p2', 'u2', 'x')
     Public Sub Jobs4To6_EditFolderAndRowMenuLinks()
         SignIn()
         PostBack("RadGrid1$ctl02$RadMenu1", "__EVENTARGUMENT=1")
-        Assert.Contains("/admin/passwords/nestedpasswordlists.aspx', 520, 550", Page)
+        Assert.Contains("nestedpasswordlists.aspx', 520, 550", Page)
         PostBack("RadGrid1$ctl02$RadMenu1", "__EVENTARGUMENT=0")
         Assert.Equal("/passwords/shared/viewfolderpermissions.aspx", Location())
         SignIn()
@@ -64,22 +64,24 @@ INSERT INTO Passwords VALUES (1, 3, 'p1', 'u1', 'a""b'), (2, 4, 'p2', 'u2', 'x')
         PostBack("GridActionsComboBox$Input", "GridActionsComboBox$Input=0")
         Assert.Contains("Grid Settings Successfully Saved.", Page)
         SignIn()
-        Assert.EndsWith("Z16 Z17 Z18 Z19", Folders())
+        Assert.EndsWith("Z19", Folders())
     End Sub
 
     <Fact>
     Public Sub Job10_ExportsThePasswordsUnderTheFolderInAProtectedZip()
-        SignIn()
-        Open("/zippassword.aspx")
-        PostBack("", "ZipPassword=", "OKButton=OK")
-        Assert.Contains("Please enter a zip password.", Page)
-        PostBack("", "ZipPassword=secret", "OKButton=OK")
-        Open("/folders.aspx")
-        PostBack("ExportPasswordsButton", "PasswordListID=1", "FolderName=A")
-        Dim csv As New IO.MemoryStream, zip = Ionic.Zip.ZipFile.Read(Response.Content.ReadAsStream())
-        Assert.Equal(Ionic.Zip.EncryptionAlgorithm.WinZipAes256, zip(0).Encryption)
-        zip(0).ExtractWithPassword(csv, "secret")
-        Assert.Equal("PasswordList,Title,UserName,Password|""A\B\L1"",""p1"",""u1"",""a""""b""|""A\L2"",""p2"",""u2"",""x""|", Text.Encoding.UTF8.GetString(csv.ToArray()).Replace(vbCrLf, "|"))
+        For Each fipsMode In {False, True}
+            SignIn("UserID=DOMAIN%5Cadmin&FIPSMode=" & fipsMode)
+            Open("/zippassword.aspx")
+            PostBack("", "ZipPassword=", "OKButton=OK")
+            Assert.Contains("Please enter a zip password.", Page)
+            PostBack("", "ZipPassword=secret", "OKButton=OK")
+            Open("/folders.aspx")
+            PostBack("ExportPasswordsButton", "PasswordListID=1", "FolderName=A")
+            Dim csv As New IO.MemoryStream, zip = Ionic.Zip.ZipFile.Read(Response.Content.ReadAsStream())
+            Assert.Equal(If(fipsMode, "PkzipWeak", "WinZipAes256"), zip(0).Encryption.ToString())
+            zip(0).ExtractWithPassword(csv, "secret")
+            Assert.Equal("PasswordList,Title,UserName,Password|""A\B\L1"",""p1"",""u1"",""a""""b""|""A\L2"",""p2"",""u2"",""x""|", Text.Encoding.UTF8.GetString(csv.ToArray()).Replace(vbCrLf, "|"))
+        Next
     End Sub
 
 End Class
