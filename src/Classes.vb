@@ -61,7 +61,6 @@ Namespace Passwordstate
                 DELETE FROM PasswordLists WHERE PasswordListID = @0", passwordListID)
         End Sub
 
-        ' ON DELETE CASCADE removes what is nested in it, at every level.
         Public Shared Sub DeleteFolderAndAllNestedItems(passwordListID As String)
             Common.Query("DELETE FROM PasswordLists WHERE PasswordListID = @0", passwordListID)
         End Sub
@@ -70,7 +69,6 @@ Namespace Passwordstate
 
     Public Class Password
 
-        ' A line for each password in the lists under the folder, at any depth.
         Public Shared Function ExportAllPasswordsInFolder(passwordListID As String, folderName As String) As String
             Dim csv As String = "PasswordList,Title,UserName,Password" & vbCrLf
             For Each row As DataRow In Common.Query("WITH RECURSIVE Tree(ID, Path) AS (SELECT CAST(@0 AS INTEGER), @1 UNION ALL

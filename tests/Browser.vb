@@ -20,7 +20,7 @@ Module Browser
         Page = Response.Content.ReadAsStringAsync().Result
     End Sub
 
-    ' Posts the page back with its hidden fields and "name=value" fields.
+    ' Posts the page's hidden fields and "name=value" fields.
     Public Sub PostBack(target As String, ParamArray fields() As String)
         Dim form = Regex.Matches(Page, "id=""(__\w+)"" value=""(.*?)""").ToDictionary(Function(m) m.Groups(1).Value, Function(m) m.Groups(2).Value)
         form("__EVENTTARGET") = target
