@@ -1,4 +1,3 @@
-' The classes that folders.aspx calls, on the SQLite database that DB names.
 Namespace Passwordstate
 
     Public Class Common

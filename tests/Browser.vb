@@ -1,4 +1,3 @@
-' Uses the program over HTTP as a browser does.
 Module Browser
     Private client As HttpClient, path As String
     Public Page As String, Response As HttpResponseMessage

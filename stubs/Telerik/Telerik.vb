@@ -1,4 +1,4 @@
-' Stand-in for the commercial Telerik UI for ASP.NET AJAX: the members that folders.aspx calls, on ASP.NET's controls.
+' Stand-in for Telerik.Web.UI: the members that folders.aspx calls, on ASP.NET's controls.
 
 Public Class RadScriptManager
     Inherits ScriptManager
