@@ -185,30 +185,32 @@ Partial Class admin_passwords_folders
         Response.ContentType = "application/zip"
         Response.AddHeader("content-disposition", "inline; filename=""" & fileName & """")
 
-        If System.IO.File.Exists(path & "upload\results-" & uniqueID & ".csv") Then
-            Using zip As New Ionic.Zip.ZipFile
-                zip.Password = Session("ZipProtection")
+        Try
+            If System.IO.File.Exists(path & "upload\results-" & uniqueID & ".csv") Then
+                Using zip As New Ionic.Zip.ZipFile
+                    zip.Password = Session("ZipProtection")
 
-                If HttpContext.Current.Session("FIPSMode") = True Then
-                Else
-                    zip.Encryption = Ionic.Zip.EncryptionAlgorithm.WinZipAes256
-                End If
+                    If HttpContext.Current.Session("FIPSMode") = True Then
+                    Else
+                        zip.Encryption = Ionic.Zip.EncryptionAlgorithm.WinZipAes256
+                    End If
 
-                ' The empty directory name puts the CSV at the root of the archive.
-                zip.AddFile(path & "upload\results-" & uniqueID & ".csv", "")
-                zip.Save(Response.OutputStream)
+                    ' The empty directory name puts the CSV at the root of the archive.
+                    zip.AddFile(path & "upload\results-" & uniqueID & ".csv", "")
+                    zip.Save(Response.OutputStream)
 
-            End Using
-        End If
+                End Using
+            End If
+        Finally
+            ' The plain-text export is removed even if streaming the zip fails.
+            If System.IO.File.Exists(path & "upload\results-" & uniqueID & ".csv") Then
+                System.IO.File.Delete(path & "upload\results-" & uniqueID & ".csv")
+            End If
 
-        ' The plain-text export is removed once the zip has been streamed.
-        If System.IO.File.Exists(path & "upload\results-" & uniqueID & ".csv") Then
-            System.IO.File.Delete(path & "upload\results-" & uniqueID & ".csv")
-        End If
-
-        ' The zip password is used for one download only.
-        Session.Remove("ZipProtection")
-        Session("ReportRunning") = False
+            ' The zip password is used for one download only.
+            Session.Remove("ZipProtection")
+            Session("ReportRunning") = False
+        End Try
         ' Ending the response stops the page markup from being appended to the zip bytes.
         HttpContext.Current.Response.End()
 
